@@ -45,13 +45,13 @@ Namespace My
     End Class
 End Namespace
 
-Namespace Resources
+Namespace My
     
     <Global.Microsoft.VisualBasic.HideModuleNameAttribute()>  _
     Friend Module SettingsModule
         
         <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
-        Friend ReadOnly Property AppSettings() As My.MySettings
+        Friend ReadOnly Property Settings() As My.MySettings
             Get
                 Return My.MySettings.Default
             End Get

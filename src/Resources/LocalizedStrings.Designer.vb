@@ -3,7 +3,7 @@ Option Explicit On
 
 Imports System
 
-Namespace Resources
+Namespace My.Resources
     
     '''<summary>
     '''  A strongly-typed resource class, for looking up localized strings, etc.
@@ -42,6 +42,24 @@ Namespace Resources
             Set
                 resourceCulture = value
             End Set
+        End Property
+        
+        Friend ReadOnly Property ArtworkImage() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ArtworkImage", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property CoverImage() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("CoverImage", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
+        End Property
+        
+        Friend ReadOnly Property ShareImage() As Global.System.Drawing.Bitmap
+            Get
+                Return CType(ResourceManager.GetObject("ShareImage", resourceCulture), Global.System.Drawing.Bitmap)
+            End Get
         End Property
     End Module
 End Namespace

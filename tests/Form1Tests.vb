@@ -1,0 +1,23 @@
+Public Class Form1Tests
+    Implements IDisposable
+
+    Private ReadOnly form As fennoTix.Form1
+
+    Public Sub New()
+        form = My.Forms.Form1
+        form.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        My.Forms.Form1 = Nothing
+    End Sub
+
+    <Fact>
+    Public Sub StartDisablesSearchDownloadAndLimit()
+        Assert.False(form.DownloadButton.Enabled)
+        Assert.False(form.PlayButton.Enabled)
+        Assert.False(form.SourceComboBox.Enabled)
+        Assert.Equal(0, form.DownloadProgress.Maximum)
+    End Sub
+End Class
