@@ -158,7 +158,7 @@ Partial Class Form1
         '
         Me.SourceComboBox.DropDownStyle = System.Windows.Forms.ComboBoxStyle.DropDownList
         Me.SourceComboBox.FormattingEnabled = True
-        Me.SourceComboBox.Items.AddRange(New Object() {"--Select--", "Farsi", "Dutch", "Spanish", "French", "Galician", "German", "Greek", "Hebrew", "Hungarian", "Icelandic"})
+        Me.SourceComboBox.Items.AddRange(New Object() {"--Select--", "10", "20", "30", "40", "50", "60", "70", "80", "90", "100"})
         Me.SourceComboBox.Location = New System.Drawing.Point(275, 18)
         Me.SourceComboBox.Name = "ComboBox1"
         Me.SourceComboBox.Size = New System.Drawing.Size(70, 21)

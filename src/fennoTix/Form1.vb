@@ -29,7 +29,7 @@ Public Class Form1
 
     Private Sub SourceComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceComboBox.SelectedIndexChanged
         ' Search is enabled only for a limit from 10 to 100.
-        If Me.SourceComboBox.SelectedItem > 9 And Me.SourceComboBox.SelectedItem < 101 Then
+        If Val(Me.SourceComboBox.SelectedItem) > 9 And Val(Me.SourceComboBox.SelectedItem) < 101 Then
             Me.DownloadButton.Enabled = True
         Else
             Me.DownloadButton.Enabled = False
