@@ -1,44 +1,149 @@
+''' <summary>
+''' Each test runs Form1 as the program does: made by My.Forms on a thread of its own and shown by
+''' Application.Run. The test drives it through Ui, which runs code on that thread.
+''' </summary>
 Public Class Form1Tests
     Implements IDisposable
 
-    Private ReadOnly form As fennoTix.Form1
+    Private form As fennoTix.Form1
+    Private ReadOnly uiThread As Threading.Thread
 
     Public Sub New()
-        form = My.Forms.Form1
-        form.Show()
-        Application.DoEvents()
+        Dim shown As New Threading.ManualResetEvent(False)
+        uiThread = New Threading.Thread(Sub()
+                                            form = My.Forms.Form1
+                                            AddHandler form.Shown, Sub() shown.Set()
+                                            Application.Run(form)
+                                        End Sub)
+        uiThread.SetApartmentState(Threading.ApartmentState.STA)
+        uiThread.Start()
+        Assert.True(shown.WaitOne(30000), "Form1 was not shown")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        My.Forms.Form1 = Nothing
+        Ui(Sub() form.Close())
+        Assert.True(uiThread.Join(30000), "closing Form1 did not end its message loop")
+    End Sub
+
+    Private Sub Ui(ByVal action As Action)
+        form.Invoke(action)
     End Sub
 
     <Fact>
     Public Sub StartDisablesSearchDownloadAndLimit()
-        Assert.False(form.DownloadButton.Enabled)
-        Assert.False(form.PlayButton.Enabled)
-        Assert.False(form.SourceComboBox.Enabled)
-        Assert.Equal(0, form.DownloadProgress.Maximum)
+        Ui(Sub()
+               Assert.False(form.DownloadButton.Enabled)
+               Assert.False(form.PlayButton.Enabled)
+               Assert.False(form.SourceComboBox.Enabled)
+               Assert.Equal(0, form.DownloadProgress.Maximum)
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub NameEnablesLimitAndClearingDisablesLimitAndButtons()
-        form.UrlTextBox.Text = "someone"
-        Assert.True(form.SourceComboBox.Enabled)
-        form.DownloadButton.Enabled = True
-        form.PlayButton.Enabled = True
-        form.UrlTextBox.Text = ""
-        Assert.False(form.SourceComboBox.Enabled)
-        Assert.False(form.DownloadButton.Enabled)
-        Assert.False(form.PlayButton.Enabled)
+        Ui(Sub()
+               form.UrlTextBox.Text = "someone"
+               Assert.True(form.SourceComboBox.Enabled)
+               form.DownloadButton.Enabled = True
+               form.PlayButton.Enabled = True
+               form.UrlTextBox.Text = ""
+               Assert.False(form.SourceComboBox.Enabled)
+               Assert.False(form.DownloadButton.Enabled)
+               Assert.False(form.PlayButton.Enabled)
+           End Sub)
     End Sub
 
     <Fact>
     Public Sub LimitEnablesSearchAndSelectPromptDisablesIt()
-        form.UrlTextBox.Text = "someone"
-        form.SourceComboBox.SelectedItem = "100"
-        Assert.True(form.DownloadButton.Enabled)
-        form.SourceComboBox.SelectedItem = "--Select--"
-        Assert.False(form.DownloadButton.Enabled)
+        Ui(Sub()
+               form.UrlTextBox.Text = "someone"
+               form.SourceComboBox.SelectedItem = "100"
+               Assert.True(form.DownloadButton.Enabled)
+               form.SourceComboBox.SelectedItem = "--Select--"
+               Assert.False(form.DownloadButton.Enabled)
+           End Sub)
+    End Sub
+
+    ''' <summary>Makes an account in the folder that the API host's stand-in serves, one file a track.</summary>
+    Private Shared Function MakeAccount(ParamArray titles As String()) As String
+        Dim name As String = "user" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        Dim folder As String = IO.Path.Combine(Environment.GetEnvironmentVariable("API_HOST_FOLDER"), name)
+        IO.Directory.CreateDirectory(folder)
+        For Each title As String In titles
+            IO.File.WriteAllText(IO.Path.Combine(folder, title & ".mp3"), "bytes of " & title)
+        Next
+        Return name
+    End Function
+
+    ''' <summary>Waits for a worker; the condition is read from this thread, as the workers read controls.</summary>
+    Private Sub WaitFor(ByVal condition As Func(Of Boolean))
+        Dim deadline As Date = Date.Now.AddSeconds(30)
+        Do Until condition()
+            Assert.True(Date.Now < deadline, "timed out")
+            Threading.Thread.Sleep(50)
+        Loop
+    End Sub
+
+    Private Sub Search(ByVal name As String)
+        Ui(Sub()
+               form.UrlTextBox.Text = name
+               form.SourceComboBox.SelectedItem = "10"
+               form.DownloadButton.PerformClick()
+           End Sub)
+        WaitFor(Function() form.PlayButton.Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub SearchListsTitlesAndTheirIdsAtTheSameIndexes()
+        Search(MakeAccount("Song One", "Song Three", "Song Two"))
+        Ui(Sub()
+               Assert.Equal({"Song One", "Song Three", "Song Two"}, form.TrackChecks.Items.Cast(Of String)())
+               Assert.Equal(3, form.TrackListBox.Items.Count)
+               Dim client As New Net.WebClient With {.Proxy = Net.WebRequest.GetSystemWebProxy()}
+               For i As Integer = 0 To 2
+                   Dim track As String = client.DownloadString("http://api.soundcloud.com/tracks/" & form.TrackListBox.Items(i) & ".json")
+                   Assert.Contains("""title"":""" & form.TrackChecks.Items(i) & """", track)
+               Next
+               Assert.Equal("Browse", form.DownloadButton.Text)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CheckingATrackSelectsItsIdAndUncheckingDeselectsIt()
+        Search(MakeAccount("Alpha", "Beta", "Gamma"))
+        Ui(Sub()
+               form.TrackChecks.SelectedIndex = 1
+               form.TrackChecks.SetItemChecked(1, True)
+               Assert.Equal({1}, form.TrackListBox.SelectedIndices.Cast(Of Integer)())
+               form.TrackChecks.SetItemChecked(1, False)
+               Assert.Empty(form.TrackListBox.SelectedIndices)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SelectAllAndDeselectAllCheckAndSelectEveryTrack()
+        Search(MakeAccount("Alpha", "Beta", "Gamma"))
+        Ui(Sub()
+               form.OpenMenuItem.PerformClick()
+               Assert.Equal(3, form.TrackChecks.CheckedItems.Count)
+               Assert.Equal(3, form.TrackListBox.SelectedItems.Count)
+               form.SaveMenuItem.PerformClick()
+               Assert.Empty(form.TrackChecks.CheckedItems)
+               Assert.Empty(form.TrackListBox.SelectedItems)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ClearListEmptiesBothListsAndResetsTheInputs()
+        Search(MakeAccount("Alpha", "Beta"))
+        Ui(Sub()
+               Assert.Equal(2, form.TrackListBox.Items.Count)
+               form.CloseMenuItem.PerformClick()
+               Assert.Empty(form.TrackChecks.Items)
+               Assert.Empty(form.TrackListBox.Items)
+               Assert.Equal("Blog...", form.UrlTextBox.Text)
+               Assert.False(form.DownloadButton.Enabled Or form.PlayButton.Enabled Or form.SourceComboBox.Enabled)
+               Assert.Equal(0, form.DownloadProgress.Maximum)
+           End Sub)
     End Sub
 End Class

@@ -1,12 +1,17 @@
 #!/usr/bin/env bash
-# Installs what this machine lacks, builds the program and its tests, and runs all tests under Xvfb.
+# Installs what this machine lacks, builds the program and its tests, starts the API host's stand-in
+# and runs all tests under Xvfb.
 set -euo pipefail
 cd "$(dirname "$0")/.."
 packages="mono-complete xvfb xauth ca-certificates-mono"
 command -v mono >/dev/null && command -v xvfb-run >/dev/null && command -v cert-sync >/dev/null ||
     { apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y $packages; }
 dotnet build tests/Tests.vbproj -o build/tests
-export MONO_IOMAP=all
+# The API host's stand-in serves a folder in which the tests make their accounts.
+export API_HOST_FOLDER="$(mktemp -d)" MONO_IOMAP=all PATH="$PWD/stubs:$PATH"
+bash stubs/ApiHost/start.sh 8090 "$API_HOST_FOLDER"
+trap 'kill "$(cat build/api-host/pid)"; rm -rf "$API_HOST_FOLDER"' EXIT
+export http_proxy=http://127.0.0.1:8090
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe"
 set +e
 xvfb-run -a mono "$runner" build/tests/Tests.dll -parallel none | tee build/tests/result.txt

@@ -69,7 +69,7 @@ Public Class Form1
 
         output = webClient3.DownloadString("https://api.soundcloud.com/users/" & Me.TitleLabel.Text & "/tracks?client_id=YOUR_CLIENT_ID&limit=" & Me.SourceComboBox.SelectedItem & "&gref=df&format=json")
         Dim l As String = output.ToString
-        Dim pattern4 As String = "{""id"":(.*?),""crea"
+        Dim pattern4 As String = "{""type"":""(.*?)"",""title"":""(.*?)"",""id"":(.*?),""crea"
         Dim r4 As New Regex(pattern4)
         Dim m4 As MatchCollection = r4.Matches(l)
         For Each match As Match In m4
