@@ -9,15 +9,15 @@ Public Class Form1Tests
     Private ReadOnly uiThread As Threading.Thread
 
     Public Sub New()
-        Dim shown As New Threading.ManualResetEvent(False)
+        Dim idle As New Threading.ManualResetEvent(False)
         uiThread = New Threading.Thread(Sub()
                                             form = My.Forms.Form1
-                                            AddHandler form.Shown, Sub() shown.Set()
+                                            AddHandler Application.Idle, Sub() idle.Set()
                                             Application.Run(form)
                                         End Sub)
         uiThread.SetApartmentState(Threading.ApartmentState.STA)
         uiThread.Start()
-        Assert.True(shown.WaitOne(30000), "Form1 was not shown")
+        Assert.True(idle.WaitOne(30000), "Form1 was not shown")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -75,22 +75,32 @@ Public Class Form1Tests
         Return name
     End Function
 
-    ''' <summary>Waits for a worker; the condition is read from this thread, as the workers read controls.</summary>
-    Private Sub WaitFor(ByVal condition As Func(Of Boolean))
+    Private Shared Sub WaitFor(ByVal condition As Func(Of Boolean))
         Dim deadline As Date = Date.Now.AddSeconds(30)
         Do Until condition()
-            Assert.True(Date.Now < deadline, "timed out")
-            Threading.Thread.Sleep(50)
+            If Date.Now > deadline Then Throw New TimeoutException()
+            Threading.Thread.Sleep(20)
         Loop
     End Sub
 
+    ''' <summary>
+    ''' Runs start on the window's thread, then holds that thread until done: Mono's X11 driver is not
+    ''' safe for a worker's changes to the window while the window's thread runs its message loop.
+    ''' A dialog that start opens is answered first, from the test's thread. EndInvoke waits for it.
+    ''' </summary>
+    Private Function RunWorker(ByVal start As Action, ByVal done As Func(Of Boolean)) As IAsyncResult
+        Return form.BeginInvoke(New Action(Sub()
+                                               start()
+                                               WaitFor(done)
+                                           End Sub))
+    End Function
+
     Private Sub Search(ByVal name As String)
-        Ui(Sub()
-               form.UrlTextBox.Text = name
-               form.SourceComboBox.SelectedItem = "10"
-               form.DownloadButton.PerformClick()
-           End Sub)
-        WaitFor(Function() form.PlayButton.Enabled)
+        form.EndInvoke(RunWorker(Sub()
+                                     form.UrlTextBox.Text = name
+                                     form.SourceComboBox.SelectedItem = "10"
+                                     form.DownloadButton.PerformClick()
+                                 End Sub, Function() form.PlayButton.Enabled))
     End Sub
 
     <Fact>
@@ -145,5 +155,69 @@ Public Class Form1Tests
                Assert.False(form.DownloadButton.Enabled Or form.PlayButton.Enabled Or form.SourceComboBox.Enabled)
                Assert.Equal(0, form.DownloadProgress.Maximum)
            End Sub)
+    End Sub
+
+    ''' <summary>Waits for a modal window of Mono's: "MessageBoxForm", or the folder dialog's "DialogForm".</summary>
+    Private Function WaitForWindow(ByVal kind As String) As Form
+        Dim window As Form = Nothing
+        WaitFor(Function()
+                    window = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = kind)
+                    Return window IsNot Nothing
+                End Function)
+        Return window
+    End Function
+
+    ''' <summary>Answers the next message box with its OK button, as a user would, and returns its text.</summary>
+    Private Function AnswerMessageBox() As String
+        Dim box As Form = WaitForWindow("MessageBoxForm")
+        box.Invoke(Sub() box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
+        Return CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box))
+    End Function
+
+    <Fact>
+    Public Sub DownloadWithNoTrackCheckedAsksForOneAndStartsNothing()
+        Search(MakeAccount("Alpha", "Beta"))
+        Dim click As IAsyncResult = form.BeginInvoke(New Action(Sub() form.PlayButton.PerformClick()))
+        Assert.Equal("Select at least one track first.", AnswerMessageBox())
+        form.EndInvoke(click)
+        Ui(Sub()
+               Assert.False(form.DownloadWorker.IsBusy)
+               Assert.Equal("", form.OutputTextBox.Text)
+               Assert.True(form.PlayButton.Enabled)
+           End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DownloadWritesTheCheckedStreamsIntoTheChosenFolderAndResets()
+        Dim name As String = MakeAccount("One", "Three", "Two")
+        Dim folder As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), Guid.NewGuid().ToString("N"))
+        IO.Directory.CreateDirectory(folder)
+        Dim ids As String() = Nothing
+        Search(name)
+        Ui(Sub()
+               ids = form.TrackListBox.Items.Cast(Of String)().ToArray()
+               For Each i As Integer In {0, 2}
+                   form.TrackChecks.SelectedIndex = i
+                   form.TrackChecks.SetItemChecked(i, True)
+               Next
+           End Sub)
+        Dim download As IAsyncResult = RunWorker(Sub() form.PlayButton.PerformClick(), Function() form.TitleLabel.Text = "Finished!")
+        Dim dialog As Form = WaitForWindow("DialogForm")
+        dialog.Invoke(Sub()
+                          Dim tree As TreeView = dialog.Controls.OfType(Of TreeView)().First()
+                          tree.GetType().GetProperty("SelectedPath").SetValue(tree, folder)
+                          dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                      End Sub)
+        Assert.Equal("Well thats all the files for now, check the folder.", AnswerMessageBox())
+        form.EndInvoke(download)
+        Assert.Equal("bytes of One", IO.File.ReadAllText(IO.Path.Combine(folder, name, ids(0), "stream")))
+        Assert.Equal("bytes of Two", IO.File.ReadAllText(IO.Path.Combine(folder, name, ids(2), "stream")))
+        Assert.False(IO.Directory.Exists(IO.Path.Combine(folder, name, ids(1))))
+        Ui(Sub()
+               Assert.Empty(form.TrackChecks.Items)
+               Assert.Empty(form.TrackListBox.Items)
+               Assert.Equal(0, form.DownloadProgress.Value)
+           End Sub)
+        IO.Directory.Delete(folder, True)
     End Sub
 End Class
