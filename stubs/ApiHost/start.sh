@@ -1,14 +1,15 @@
 #!/usr/bin/env bash
 # Starts the API host's stand-in (ApiHost.vb) in the background on 127.0.0.1:PORT, serving FOLDER, and
 # returns once it listens; its pid is in build/api-host/pid. On first use it makes a local CA and a
-# certificate for the host with openssl, and has Mono trust that CA.
+# certificate for the host with openssl, and has Mono trust that CA; each CA has a subject of its own,
+# since Mono's store files certificates by subject and cert-sync drops the ones it is not given.
 # Usage: bash stubs/ApiHost/start.sh PORT FOLDER
 set -euo pipefail
 here="$(cd "$(dirname "$0")" && pwd)"
 out="$here/../../build/api-host"
 mkdir -p "$out"
 if [ ! -f "$out/host.pfx" ]; then
-    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=API host stand-in CA" -keyout "$out/ca.key" -out "$out/ca.crt"
+    openssl req -x509 -newkey rsa:2048 -nodes -days 3650 -subj "/CN=API host stand-in CA $(openssl rand -hex 8)" -keyout "$out/ca.key" -out "$out/ca.crt"
     openssl req -newkey rsa:2048 -nodes -subj "/CN=api.soundcloud.com" -keyout "$out/host.key" -out "$out/host.csr"
     printf 'subjectAltName=DNS:api.soundcloud.com\n' > "$out/host.ext"
     openssl x509 -req -in "$out/host.csr" -CA "$out/ca.crt" -CAkey "$out/ca.key" -CAcreateserial -days 3650 -extfile "$out/host.ext" -out "$out/host.crt"
