@@ -1,8 +1,8 @@
 #!/usr/bin/env bash
 # Starts the API host's stand-in (ApiHost.vb) in the background on 127.0.0.1:PORT, serving FOLDER, and
 # returns once it listens; its pid is in build/api-host/pid. On first use it makes a local CA and a
-# certificate for the host with openssl, and has Mono trust that CA; each CA has a subject of its own,
-# since Mono's store files certificates by subject and cert-sync drops the ones it is not given.
+# certificate for the host with openssl; each time it has Mono trust that CA. Each CA has a subject of
+# its own, since Mono's store files certificates by subject and cert-sync drops the ones it is not given.
 # Usage: bash stubs/ApiHost/start.sh PORT FOLDER
 set -euo pipefail
 here="$(cd "$(dirname "$0")" && pwd)"
@@ -14,8 +14,8 @@ if [ ! -f "$out/host.pfx" ]; then
     printf 'subjectAltName=DNS:api.soundcloud.com\n' > "$out/host.ext"
     openssl x509 -req -in "$out/host.csr" -CA "$out/ca.crt" -CAkey "$out/ca.key" -CAcreateserial -days 3650 -extfile "$out/host.ext" -out "$out/host.crt"
     openssl pkcs12 -export -inkey "$out/host.key" -in "$out/host.crt" -out "$out/host.pfx" -passout pass: -certpbe PBE-SHA1-3DES -keypbe PBE-SHA1-3DES -macalg sha1
-    cert-sync --user "$out/ca.crt"
 fi
+cert-sync --user "$out/ca.crt" >/dev/null
 dotnet build "$here/ApiHost.vbproj" -o "$out/bin" >/dev/null
 mono "$out/bin/ApiHost.exe" "$1" "$2" "$out/host.pfx" &
 echo $! > "$out/pid"
