@@ -58,9 +58,9 @@ Public Class Form1
         output = webClient3.DownloadString("https://api.soundcloud.com/resolve.json?url=http://soundcloud.com/" + Me.UrlTextBox.Text.ToString + "&_status_code_map=%7B%22302%22%3A200%7D&client_id=YOUR_CLIENT_ID&_status_format=json")
         u = output.ToString
 
-        ' Each match overwrites TitleLabel, so the last matching script tag wins; that text
-        ' becomes the user segment of the next request.
-        pattern3 = "<script crossorigin=""anonymous"" src=""(.*?)com/assets/.*?\.js""></script>"
+        ' The resolve answer is JSON whose "location" is the account's API address; the user id in it
+        ' goes to TitleLabel and becomes the user segment of the next request.
+        pattern3 = """location"":""[^""]*?users\\?/(\d+)"
         Dim r3 As New Regex(pattern3)
         Dim m3 As MatchCollection = r3.Matches(u)
         For Each match_y As Match In m3

@@ -87,7 +87,8 @@ Module ApiHost
         If path.Length = 1 AndAlso path(0) = "resolve.json" AndAlso query.ContainsKey("url") Then
             Dim name As String = query("url").Replace("http://soundcloud.com/", "")
             Dim index As Integer = Array.FindIndex(accounts, Function(a) IO.Path.GetFileName(a) = name)
-            If index >= 0 Then body = "<script crossorigin=""anonymous"" src=""" & (100 + index) & "com/assets/app.js""></script>"
+            ' The redirect to the account, as a JSON status, the form that _status_code_map and _status_format ask for.
+            If index >= 0 Then body = "{""status"":""302 - Found"",""location"":""https://" & Host & "/users/" & (100 + index) & """}"
         ElseIf path.Length = 3 AndAlso path(0) = "users" AndAlso path(2) = "tracks" Then
             Dim user, limit As Integer
             If Not query.ContainsKey("limit") OrElse Not Integer.TryParse(query("limit"), limit) Then limit = 50
