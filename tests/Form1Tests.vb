@@ -83,28 +83,30 @@ Public Class Form1Tests
         Loop
     End Sub
 
-    ''' <summary>
-    ''' Runs start on the window's thread, then holds that thread until done: Mono's X11 driver is not
-    ''' safe for a worker's changes to the window while the window's thread runs its message loop.
-    ''' A dialog that start opens is answered first, from the test's thread. EndInvoke waits for it.
-    ''' </summary>
-    Private Function RunWorker(ByVal start As Action, ByVal done As Func(Of Boolean)) As IAsyncResult
-        Return form.BeginInvoke(New Action(Sub()
-                                               start()
-                                               WaitFor(done)
-                                           End Sub))
+    ''' <summary>Waits, while the window's thread runs on, until condition holds on that thread.</summary>
+    Private Sub WaitOnUi(ByVal condition As Func(Of Boolean))
+        WaitFor(Function() CBool(form.Invoke(condition)))
+    End Sub
+
+    ''' <summary>Counts the changes to the control's text made off the window's thread.</summary>
+    Private Function CountOffThreadChanges(ByVal control As Control) As Func(Of Integer)
+        Dim count As Integer
+        Ui(Sub() AddHandler control.TextChanged, Sub() If form.InvokeRequired Then count += 1)
+        Return Function() count
     End Function
 
     Private Sub Search(ByVal name As String)
-        form.EndInvoke(RunWorker(Sub()
-                                     form.UrlTextBox.Text = name
-                                     form.SourceComboBox.SelectedItem = "10"
-                                     form.DownloadButton.PerformClick()
-                                 End Sub, Function() form.PlayButton.Enabled))
+        Ui(Sub()
+               form.UrlTextBox.Text = name
+               form.SourceComboBox.SelectedItem = "10"
+               form.DownloadButton.PerformClick()
+           End Sub)
+        WaitOnUi(Function() form.PlayButton.Enabled)
     End Sub
 
     <Fact>
     Public Sub SearchListsTitlesAndTheirIdsAtTheSameIndexes()
+        Dim offThread As Func(Of Integer) = CountOffThreadChanges(form.DownloadButton)
         Search(MakeAccount("Song One", "Song Three", "Song Two"))
         Ui(Sub()
                Assert.Equal({"Song One", "Song Three", "Song Two"}, form.TrackChecks.Items.Cast(Of String)())
@@ -116,6 +118,7 @@ Public Class Form1Tests
                Next
                Assert.Equal("Browse", form.DownloadButton.Text)
            End Sub)
+        Assert.Equal(0, offThread())
     End Sub
 
     <Fact>
@@ -201,15 +204,18 @@ Public Class Form1Tests
                    form.TrackChecks.SetItemChecked(i, True)
                Next
            End Sub)
-        Dim download As IAsyncResult = RunWorker(Sub() form.PlayButton.PerformClick(), Function() form.TitleLabel.Text = "Finished!")
+        Dim offThread As Func(Of Integer) = CountOffThreadChanges(form.TitleLabel)
+        Dim click As IAsyncResult = form.BeginInvoke(New Action(Sub() form.PlayButton.PerformClick()))
         Dim dialog As Form = WaitForWindow("DialogForm")
         dialog.Invoke(Sub()
                           Dim tree As TreeView = dialog.Controls.OfType(Of TreeView)().First()
                           tree.GetType().GetProperty("SelectedPath").SetValue(tree, folder)
                           dialog.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
                       End Sub)
+        form.EndInvoke(click)
         Assert.Equal("Well thats all the files for now, check the folder.", AnswerMessageBox())
-        form.EndInvoke(download)
+        WaitOnUi(Function() form.TitleLabel.Text = "Finished!")
+        Assert.Equal(0, offThread())
         Assert.Equal("bytes of One", IO.File.ReadAllText(IO.Path.Combine(folder, name, ids(0), "stream")))
         Assert.Equal("bytes of Two", IO.File.ReadAllText(IO.Path.Combine(folder, name, ids(2), "stream")))
         Assert.False(IO.Directory.Exists(IO.Path.Combine(folder, name, ids(1))))

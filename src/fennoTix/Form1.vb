@@ -64,7 +64,7 @@ Public Class Form1
         Dim r3 As New Regex(pattern3)
         Dim m3 As MatchCollection = r3.Matches(u)
         For Each match_y As Match In m3
-            Me.TitleLabel.Text = match_y.Groups(1).Value
+            Me.Invoke(Sub() Me.TitleLabel.Text = match_y.Groups(1).Value)
         Next
 
         output = webClient3.DownloadString("https://api.soundcloud.com/users/" & Me.TitleLabel.Text & "/tracks?client_id=YOUR_CLIENT_ID&limit=" & Me.SourceComboBox.SelectedItem & "&gref=df&format=json")
@@ -73,24 +73,28 @@ Public Class Form1
         Dim r4 As New Regex(pattern4)
         Dim m4 As MatchCollection = r4.Matches(l)
         For Each match As Match In m4
-            ' StatusLabel keeps the last type marker seen, and later matches are listed only while
-            ' it reads "type1".
-            If match.Groups(1).Value = "type1" Or match.Groups(1).Value = "type2" Then
-                Me.StatusLabel.Text = match.Groups(1).Value
-            End If
-            If Me.StatusLabel.Text = "type1" Then
-                If match.Groups(3).Value <> Me.TitleLabel.Text Then
-                    If match.Groups(2).Length > 1 Then
-                        Me.TrackChecks.Items.Add(match.Groups(2).Value)
-                    End If
-                    If match.Groups(3).Length > 1 Then
-                        Me.TrackListBox.Items.Add(match.Groups(3).Value)
+            Me.Invoke(Sub()
+                ' StatusLabel keeps the last type marker seen, and later matches are listed only while
+                ' it reads "type1".
+                If match.Groups(1).Value = "type1" Or match.Groups(1).Value = "type2" Then
+                    Me.StatusLabel.Text = match.Groups(1).Value
+                End If
+                If Me.StatusLabel.Text = "type1" Then
+                    If match.Groups(3).Value <> Me.TitleLabel.Text Then
+                        If match.Groups(2).Length > 1 Then
+                            Me.TrackChecks.Items.Add(match.Groups(2).Value)
+                        End If
+                        If match.Groups(3).Length > 1 Then
+                            Me.TrackListBox.Items.Add(match.Groups(3).Value)
+                        End If
                     End If
                 End If
-            End If
+            End Sub)
         Next
-        Me.DownloadButton.Text = "Browse"
-        Me.PlayButton.Enabled = True
+        Me.Invoke(Sub()
+            Me.DownloadButton.Text = "Browse"
+            Me.PlayButton.Enabled = True
+        End Sub)
     End Sub
 
     Private Sub TrackChecks_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles TrackChecks.ItemCheck
@@ -201,7 +205,7 @@ Public Class Form1
                     End Try
                     ' This advances once per stream_url match, even when that download failed,
                     ' against the Maximum counted from the selection.
-                    Me.DownloadProgress.Value = Me.DownloadProgress.Value + 1
+                    Me.Invoke(Sub() Me.DownloadProgress.Value = Me.DownloadProgress.Value + 1)
                 Next
                 i += 1
             Next
@@ -214,22 +218,24 @@ Public Class Form1
         ' This runs after success or failure and opens the same name subfolder used in the
         ' targets.
         Process.Start("explorer.exe", """" & Me.OutputTextBox.Text & "\" & Me.UrlTextBox.Text & """")
-        Me.TrackChecks.Items.Clear()
-        Me.TrackListBox.Items.Clear()
-        Me.TrackChecks.Enabled = True
-        Me.UrlTextBox.Enabled = True
-        ' Setting the text fires TextChanged, which enables the combo box again, so it is disabled
-        ' after this.
-        Me.UrlTextBox.Text = "Blog..."
-        Me.DownloadButton.Enabled = False
-        Me.PlayButton.Enabled = False
-        Me.PlayButton.Text = "Killed"
-        ' The limit is cleared so a new one must be picked before the next search.
-        Me.SourceComboBox.SelectedIndex = -1
-        Me.SourceComboBox.Enabled = False
-        Me.DownloadProgress.Value = 0
-        Me.DownloadProgress.Maximum = 0
-        Me.TitleLabel.Text = "Finished!"
+        Me.Invoke(Sub()
+            Me.TrackChecks.Items.Clear()
+            Me.TrackListBox.Items.Clear()
+            Me.TrackChecks.Enabled = True
+            Me.UrlTextBox.Enabled = True
+            ' Setting the text fires TextChanged, which enables the combo box again, so it is disabled
+            ' after this.
+            Me.UrlTextBox.Text = "Blog..."
+            Me.DownloadButton.Enabled = False
+            Me.PlayButton.Enabled = False
+            Me.PlayButton.Text = "Killed"
+            ' The limit is cleared so a new one must be picked before the next search.
+            Me.SourceComboBox.SelectedIndex = -1
+            Me.SourceComboBox.Enabled = False
+            Me.DownloadProgress.Value = 0
+            Me.DownloadProgress.Maximum = 0
+            Me.TitleLabel.Text = "Finished!"
+        End Sub)
     End Sub
 
     ''' <summary>
