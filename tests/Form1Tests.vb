@@ -1,28 +1,41 @@
 ''' <summary>
-''' Each test runs Form1 as the program does: made by My.Forms on a thread of its own and shown by
-''' Application.Run. The test drives it through Ui, which runs code on that thread.
+''' Each test runs Form1 as the program does: made by My.Forms and shown by Application.Run, on one
+''' thread for all tests, since Mono hands a BackgroundWorker's completion to the thread that made the
+''' first window. The test drives it through Ui, which runs code on that thread.
 ''' </summary>
 Public Class Form1Tests
     Implements IDisposable
 
+    Private Shared ReadOnly windows As New Concurrent.BlockingCollection(Of Action)
+    Private Shared ReadOnly uiThread As Threading.Thread = StartUiThread()
     Private form As fennoTix.Form1
-    Private ReadOnly uiThread As Threading.Thread
+    Private ReadOnly closed As New Threading.ManualResetEvent(False)
+
+    Private Shared Function StartUiThread() As Threading.Thread
+        Dim thread As New Threading.Thread(Sub()
+                                               For Each run As Action In windows.GetConsumingEnumerable()
+                                                   run()
+                                               Next
+                                           End Sub) With {.IsBackground = True}
+        thread.SetApartmentState(Threading.ApartmentState.STA)
+        thread.Start()
+        Return thread
+    End Function
 
     Public Sub New()
         Dim idle As New Threading.ManualResetEvent(False)
-        uiThread = New Threading.Thread(Sub()
-                                            form = My.Forms.Form1
-                                            AddHandler Application.Idle, Sub() idle.Set()
-                                            Application.Run(form)
-                                        End Sub)
-        uiThread.SetApartmentState(Threading.ApartmentState.STA)
-        uiThread.Start()
+        windows.Add(Sub()
+                        form = My.Forms.Form1
+                        AddHandler Application.Idle, Sub() idle.Set()
+                        Application.Run(form)
+                        closed.Set()
+                    End Sub)
         Assert.True(idle.WaitOne(30000), "Form1 was not shown")
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Ui(Sub() form.Close())
-        Assert.True(uiThread.Join(30000), "closing Form1 did not end its message loop")
+        Assert.True(closed.WaitOne(30000), "closing Form1 did not end its message loop")
     End Sub
 
     Private Sub Ui(ByVal action As Action)
@@ -119,6 +132,20 @@ Public Class Form1Tests
                Assert.Equal("Browse", form.DownloadButton.Text)
            End Sub)
         Assert.Equal(0, offThread())
+    End Sub
+
+    <Fact>
+    Public Sub SearchForAnUnknownNameIsReportedAndUnlocksTheInputs()
+        Ui(Sub()
+               form.UrlTextBox.Text = "nobody" & Guid.NewGuid().ToString("N")
+               form.SourceComboBox.SelectedItem = "10"
+               form.DownloadButton.PerformClick()
+           End Sub)
+        Assert.Contains("404", AnswerMessageBox())
+        Ui(Sub()
+               Assert.True(form.UrlTextBox.Enabled And form.SourceComboBox.Enabled And form.DownloadButton.Enabled)
+               Assert.Equal("Browse", form.DownloadButton.Text)
+           End Sub)
     End Sub
 
     <Fact>

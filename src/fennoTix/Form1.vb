@@ -97,6 +97,18 @@ Public Class Form1
         End Sub)
     End Sub
 
+    Private Sub SearchWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles SearchWorker.RunWorkerCompleted
+        ' A failed search, such as for a name that the API host does not know, is reported and the
+        ' inputs are unlocked for another try.
+        If e.Error IsNot Nothing Then
+            MsgBox(e.Error.Message, MsgBoxStyle.Exclamation, "Error Retrieving..")
+            Me.DownloadButton.Text = "Browse"
+            Me.DownloadButton.Enabled = True
+            Me.SourceComboBox.Enabled = True
+            Me.UrlTextBox.Enabled = True
+        End If
+    End Sub
+
     Private Sub TrackChecks_ItemCheck(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemCheckEventArgs) Handles TrackChecks.ItemCheck
         ' ItemCheck fires before the state changes, so Unchecked here means the item is being
         ' checked. Its selection is mirrored by index in TrackListBox, so both lists must hold the
