@@ -120,9 +120,9 @@ Public Class Form1Tests
     <Fact>
     Public Sub SearchListsTitlesAndTheirIdsAtTheSameIndexes()
         Dim offThread As Func(Of Integer) = CountOffThreadChanges(form.DownloadButton)
-        Search(MakeAccount("Song One", "Song Three", "Song Two"))
+        Search(MakeAccount("A", "Song One", "Song Two"))
         Ui(Sub()
-               Assert.Equal({"Song One", "Song Three", "Song Two"}, form.TrackChecks.Items.Cast(Of String)())
+               Assert.Equal({"A", "Song One", "Song Two"}, form.TrackChecks.Items.Cast(Of String)())
                Assert.Equal(3, form.TrackListBox.Items.Count)
                Dim client As New Net.WebClient With {.Proxy = Net.WebRequest.GetSystemWebProxy()}
                For i As Integer = 0 To 2

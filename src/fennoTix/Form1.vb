@@ -81,7 +81,7 @@ Public Class Form1
                 End If
                 If Me.StatusLabel.Text = "type1" Then
                     If match.Groups(3).Value <> Me.TitleLabel.Text Then
-                        If match.Groups(2).Length > 1 Then
+                        If match.Groups(2).Length > 0 Then
                             Me.TrackChecks.Items.Add(match.Groups(2).Value)
                         End If
                         If match.Groups(3).Length > 1 Then
