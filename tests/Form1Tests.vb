@@ -108,12 +108,16 @@ Public Class Form1Tests
         Return Function() count
     End Function
 
-    Private Sub Search(ByVal name As String)
+    Private Sub StartSearch(ByVal name As String)
         Ui(Sub()
                form.UrlTextBox.Text = name
                form.SourceComboBox.SelectedItem = "10"
                form.DownloadButton.PerformClick()
            End Sub)
+    End Sub
+
+    Private Sub Search(ByVal name As String)
+        StartSearch(name)
         WaitOnUi(Function() form.PlayButton.Enabled)
     End Sub
 
@@ -136,11 +140,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub SearchForAnUnknownNameIsReportedAndUnlocksTheInputs()
-        Ui(Sub()
-               form.UrlTextBox.Text = "nobody" & Guid.NewGuid().ToString("N")
-               form.SourceComboBox.SelectedItem = "10"
-               form.DownloadButton.PerformClick()
-           End Sub)
+        StartSearch("nobody" & Guid.NewGuid().ToString("N"))
         Assert.Contains("404", AnswerMessageBox())
         Ui(Sub()
                Assert.True(form.UrlTextBox.Enabled And form.SourceComboBox.Enabled And form.DownloadButton.Enabled)
