@@ -45,8 +45,8 @@ Public Class Form1Tests
     <Fact>
     Public Sub StartDisablesSearchDownloadAndLimit()
         Ui(Sub()
+               Assert.False(form.SearchButton.Enabled)
                Assert.False(form.DownloadButton.Enabled)
-               Assert.False(form.PlayButton.Enabled)
                Assert.False(form.SourceComboBox.Enabled)
                Assert.Equal(0, form.DownloadProgress.Maximum)
            End Sub)
@@ -57,12 +57,12 @@ Public Class Form1Tests
         Ui(Sub()
                form.UrlTextBox.Text = "someone"
                Assert.True(form.SourceComboBox.Enabled)
+               form.SearchButton.Enabled = True
                form.DownloadButton.Enabled = True
-               form.PlayButton.Enabled = True
                form.UrlTextBox.Text = ""
                Assert.False(form.SourceComboBox.Enabled)
+               Assert.False(form.SearchButton.Enabled)
                Assert.False(form.DownloadButton.Enabled)
-               Assert.False(form.PlayButton.Enabled)
            End Sub)
     End Sub
 
@@ -71,9 +71,9 @@ Public Class Form1Tests
         Ui(Sub()
                form.UrlTextBox.Text = "someone"
                form.SourceComboBox.SelectedItem = "100"
-               Assert.True(form.DownloadButton.Enabled)
+               Assert.True(form.SearchButton.Enabled)
                form.SourceComboBox.SelectedItem = "--Select--"
-               Assert.False(form.DownloadButton.Enabled)
+               Assert.False(form.SearchButton.Enabled)
            End Sub)
     End Sub
 
@@ -112,18 +112,18 @@ Public Class Form1Tests
         Ui(Sub()
                form.UrlTextBox.Text = name
                form.SourceComboBox.SelectedItem = "10"
-               form.DownloadButton.PerformClick()
+               form.SearchButton.PerformClick()
            End Sub)
     End Sub
 
     Private Sub Search(ByVal name As String)
         StartSearch(name)
-        WaitOnUi(Function() form.PlayButton.Enabled)
+        WaitOnUi(Function() form.DownloadButton.Enabled)
     End Sub
 
     <Fact>
     Public Sub SearchListsTitlesAndTheirIdsAtTheSameIndexes()
-        Dim offThread As Func(Of Integer) = CountOffThreadChanges(form.DownloadButton)
+        Dim offThread As Func(Of Integer) = CountOffThreadChanges(form.SearchButton)
         Search(MakeAccount("A", "Song One", "Song Two"))
         Ui(Sub()
                Assert.Equal({"A", "Song One", "Song Two"}, form.TrackChecks.Items.Cast(Of String)())
@@ -133,7 +133,7 @@ Public Class Form1Tests
                    Dim track As String = client.DownloadString("http://api.soundcloud.com/tracks/" & form.TrackListBox.Items(i) & ".json")
                    Assert.Contains("""title"":""" & form.TrackChecks.Items(i) & """", track)
                Next
-               Assert.Equal("Browse", form.DownloadButton.Text)
+               Assert.Equal("Browse", form.SearchButton.Text)
            End Sub)
         Assert.Equal(0, offThread())
     End Sub
@@ -143,8 +143,8 @@ Public Class Form1Tests
         StartSearch("nobody" & Guid.NewGuid().ToString("N"))
         Assert.Contains("404", AnswerMessageBox())
         Ui(Sub()
-               Assert.True(form.UrlTextBox.Enabled And form.SourceComboBox.Enabled And form.DownloadButton.Enabled)
-               Assert.Equal("Browse", form.DownloadButton.Text)
+               Assert.True(form.UrlTextBox.Enabled And form.SourceComboBox.Enabled And form.SearchButton.Enabled)
+               Assert.Equal("Browse", form.SearchButton.Text)
            End Sub)
     End Sub
 
@@ -182,7 +182,7 @@ Public Class Form1Tests
                Assert.Empty(form.TrackChecks.Items)
                Assert.Empty(form.TrackListBox.Items)
                Assert.Equal("Blog...", form.UrlTextBox.Text)
-               Assert.False(form.DownloadButton.Enabled Or form.PlayButton.Enabled Or form.SourceComboBox.Enabled)
+               Assert.False(form.SearchButton.Enabled Or form.DownloadButton.Enabled Or form.SourceComboBox.Enabled)
                Assert.Equal(0, form.DownloadProgress.Maximum)
            End Sub)
     End Sub
@@ -207,13 +207,13 @@ Public Class Form1Tests
     <Fact>
     Public Sub DownloadWithNoTrackCheckedAsksForOneAndStartsNothing()
         Search(MakeAccount("Alpha", "Beta"))
-        Dim click As IAsyncResult = form.BeginInvoke(New Action(Sub() form.PlayButton.PerformClick()))
+        Dim click As IAsyncResult = form.BeginInvoke(New Action(Sub() form.DownloadButton.PerformClick()))
         Assert.Equal("Select at least one track first.", AnswerMessageBox())
         form.EndInvoke(click)
         Ui(Sub()
                Assert.False(form.DownloadWorker.IsBusy)
                Assert.Equal("", form.OutputTextBox.Text)
-               Assert.True(form.PlayButton.Enabled)
+               Assert.True(form.DownloadButton.Enabled)
            End Sub)
     End Sub
 
@@ -232,7 +232,7 @@ Public Class Form1Tests
                Next
            End Sub)
         Dim offThread As Func(Of Integer) = CountOffThreadChanges(form.TitleLabel)
-        Dim click As IAsyncResult = form.BeginInvoke(New Action(Sub() form.PlayButton.PerformClick()))
+        Dim click As IAsyncResult = form.BeginInvoke(New Action(Sub() form.DownloadButton.PerformClick()))
         Dim dialog As Form = WaitForWindow("DialogForm")
         dialog.Invoke(Sub()
                           Dim tree As TreeView = dialog.Controls.OfType(Of TreeView)().First()

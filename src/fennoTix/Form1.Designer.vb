@@ -31,9 +31,9 @@ Partial Class Form1
         Me.TrackLabel = New System.Windows.Forms.Label()
         Me.DownloadProgress = New System.Windows.Forms.ProgressBar()
         Me.SearchGroup = New System.Windows.Forms.GroupBox()
-        Me.PlayButton = New System.Windows.Forms.Button()
-        Me.ResultsGroup = New System.Windows.Forms.GroupBox()
         Me.DownloadButton = New System.Windows.Forms.Button()
+        Me.ResultsGroup = New System.Windows.Forms.GroupBox()
+        Me.SearchButton = New System.Windows.Forms.Button()
         Me.SourceComboBox = New System.Windows.Forms.ComboBox()
         Me.CountLabel = New System.Windows.Forms.Label()
         Me.UrlTextBox = New System.Windows.Forms.TextBox()
@@ -115,7 +115,7 @@ Partial Class Form1
         'SearchGroup
         '
         Me.SearchGroup.Controls.Add(Me.DownloadProgress)
-        Me.SearchGroup.Controls.Add(Me.PlayButton)
+        Me.SearchGroup.Controls.Add(Me.DownloadButton)
         Me.SearchGroup.Location = New System.Drawing.Point(11, 314)
         Me.SearchGroup.Name = "GroupBox1"
         Me.SearchGroup.Size = New System.Drawing.Size(475, 54)
@@ -123,18 +123,18 @@ Partial Class Form1
         Me.SearchGroup.TabStop = False
         Me.SearchGroup.Text = "Progress"
         '
-        'PlayButton
+        'DownloadButton
         '
-        Me.PlayButton.Location = New System.Drawing.Point(6, 19)
-        Me.PlayButton.Name = "Button1"
-        Me.PlayButton.Size = New System.Drawing.Size(109, 25)
-        Me.PlayButton.TabIndex = 5
-        Me.PlayButton.Text = "Kill Download"
-        Me.PlayButton.UseVisualStyleBackColor = True
+        Me.DownloadButton.Location = New System.Drawing.Point(6, 19)
+        Me.DownloadButton.Name = "Button1"
+        Me.DownloadButton.Size = New System.Drawing.Size(109, 25)
+        Me.DownloadButton.TabIndex = 5
+        Me.DownloadButton.Text = "Kill Download"
+        Me.DownloadButton.UseVisualStyleBackColor = True
         '
         'ResultsGroup
         '
-        Me.ResultsGroup.Controls.Add(Me.DownloadButton)
+        Me.ResultsGroup.Controls.Add(Me.SearchButton)
         Me.ResultsGroup.Controls.Add(Me.SourceComboBox)
         Me.ResultsGroup.Controls.Add(Me.CountLabel)
         Me.ResultsGroup.Controls.Add(Me.UrlTextBox)
@@ -145,14 +145,14 @@ Partial Class Form1
         Me.ResultsGroup.TabStop = False
         Me.ResultsGroup.Text = "Download location"
         '
-        'DownloadButton
+        'SearchButton
         '
-        Me.DownloadButton.Location = New System.Drawing.Point(353, 10)
-        Me.DownloadButton.Name = "Button3"
-        Me.DownloadButton.Size = New System.Drawing.Size(117, 33)
-        Me.DownloadButton.TabIndex = 3
-        Me.DownloadButton.Text = "Browse"
-        Me.DownloadButton.UseVisualStyleBackColor = True
+        Me.SearchButton.Location = New System.Drawing.Point(353, 10)
+        Me.SearchButton.Name = "Button3"
+        Me.SearchButton.Size = New System.Drawing.Size(117, 33)
+        Me.SearchButton.TabIndex = 3
+        Me.SearchButton.Text = "Browse"
+        Me.SearchButton.UseVisualStyleBackColor = True
         '
         'SourceComboBox
         '
@@ -343,10 +343,10 @@ Partial Class Form1
     Friend WithEvents TrackLabel As System.Windows.Forms.Label
     Friend WithEvents DownloadProgress As System.Windows.Forms.ProgressBar
     Friend WithEvents SearchGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents PlayButton As System.Windows.Forms.Button
+    Friend WithEvents DownloadButton As System.Windows.Forms.Button
     Friend WithEvents ArtworkBox As System.Windows.Forms.PictureBox
     Friend WithEvents ResultsGroup As System.Windows.Forms.GroupBox
-    Friend WithEvents DownloadButton As System.Windows.Forms.Button
+    Friend WithEvents SearchButton As System.Windows.Forms.Button
     Friend WithEvents SourceComboBox As System.Windows.Forms.ComboBox
     Friend WithEvents CountLabel As System.Windows.Forms.Label
     Friend WithEvents UrlTextBox As System.Windows.Forms.TextBox

@@ -8,8 +8,8 @@ Public Class Form1
 
     Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Control.CheckForIllegalCrossThreadCalls = False
+        Me.SearchButton.Enabled = False
         Me.DownloadButton.Enabled = False
-        Me.PlayButton.Enabled = False
         Me.SourceComboBox.Enabled = False
         Me.DownloadProgress.Maximum = 0
     End Sub
@@ -20,8 +20,8 @@ Public Class Form1
     Private Sub UrlTextBox_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles UrlTextBox.TextChanged
         If Me.UrlTextBox.Text = "" Then
             Me.SourceComboBox.Enabled = False
+            Me.SearchButton.Enabled = False
             Me.DownloadButton.Enabled = False
-            Me.PlayButton.Enabled = False
         Else
             Me.SourceComboBox.Enabled = True
         End If
@@ -30,9 +30,9 @@ Public Class Form1
     Private Sub SourceComboBox_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles SourceComboBox.SelectedIndexChanged
         ' Search is enabled only for a limit from 10 to 100.
         If Val(Me.SourceComboBox.SelectedItem) > 9 And Val(Me.SourceComboBox.SelectedItem) < 101 Then
-            Me.DownloadButton.Enabled = True
+            Me.SearchButton.Enabled = True
         Else
-            Me.DownloadButton.Enabled = False
+            Me.SearchButton.Enabled = False
         End If
     End Sub
 
@@ -40,9 +40,9 @@ Public Class Form1
     ''' Inputs are locked before the worker starts because it reads the name and limit straight from
     ''' these controls.
     ''' </summary>
-    Private Sub DownloadButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles DownloadButton.Click
-        Me.DownloadButton.Text = "Please wait..."
-        Me.DownloadButton.Enabled = False
+    Private Sub SearchButton_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles SearchButton.Click
+        Me.SearchButton.Text = "Please wait..."
+        Me.SearchButton.Enabled = False
         Me.OutputTextBox.Text = ""
         Me.SourceComboBox.Enabled = False
         Me.UrlTextBox.Enabled = False
@@ -92,8 +92,8 @@ Public Class Form1
             End Sub)
         Next
         Me.Invoke(Sub()
-            Me.DownloadButton.Text = "Browse"
-            Me.PlayButton.Enabled = True
+            Me.SearchButton.Text = "Browse"
+            Me.DownloadButton.Enabled = True
         End Sub)
     End Sub
 
@@ -102,8 +102,8 @@ Public Class Form1
         ' inputs are unlocked for another try.
         If e.Error IsNot Nothing Then
             MsgBox(e.Error.Message, MsgBoxStyle.Exclamation, "Error Retrieving..")
-            Me.DownloadButton.Text = "Browse"
-            Me.DownloadButton.Enabled = True
+            Me.SearchButton.Text = "Browse"
+            Me.SearchButton.Enabled = True
             Me.SourceComboBox.Enabled = True
             Me.UrlTextBox.Enabled = True
         End If
@@ -150,13 +150,13 @@ Public Class Form1
         ' Setting the text re-enables the combo box through TextChanged; the next lines disable it
         ' again, so keep them after this one.
         Me.UrlTextBox.Text = "Blog..."
+        Me.SearchButton.Enabled = False
         Me.DownloadButton.Enabled = False
-        Me.PlayButton.Enabled = False
         Me.SourceComboBox.Enabled = False
         Me.DownloadProgress.Maximum = 0
     End Sub
 
-    Private Sub PlayButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles PlayButton.Click
+    Private Sub DownloadButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DownloadButton.Click
         If Me.TrackChecks.CheckedItems.Count > 0 Then
             Dim FolderBrowser As New FolderBrowserDialog
             ' Show the FolderBrowserDialog.
@@ -169,9 +169,9 @@ Public Class Form1
                 Me.TrackChecks.Enabled = False
                 Me.UrlTextBox.Enabled = False
                 Me.SourceComboBox.Enabled = False
+                Me.SearchButton.Enabled = False
                 Me.DownloadButton.Enabled = False
-                Me.PlayButton.Enabled = False
-                Me.PlayButton.Text = "Downloading..."
+                Me.DownloadButton.Text = "Downloading..."
                 Dim j As Integer
                 For j = 0 To Me.TrackListBox.SelectedItems.Count - 1
                     ' Maximum starts at 0 and grows by one per selected track.
@@ -238,9 +238,9 @@ Public Class Form1
             ' Setting the text fires TextChanged, which enables the combo box again, so it is disabled
             ' after this.
             Me.UrlTextBox.Text = "Blog..."
+            Me.SearchButton.Enabled = False
             Me.DownloadButton.Enabled = False
-            Me.PlayButton.Enabled = False
-            Me.PlayButton.Text = "Killed"
+            Me.DownloadButton.Text = "Killed"
             ' The limit is cleared so a new one must be picked before the next search.
             Me.SourceComboBox.SelectedIndex = -1
             Me.SourceComboBox.Enabled = False
