@@ -44,10 +44,10 @@ Partial Class Form1
         Me.OptionsGroup = New System.Windows.Forms.GroupBox()
         Me.TrackChecks = New System.Windows.Forms.CheckedListBox()
         Me.TrackContextMenu = New System.Windows.Forms.ContextMenuStrip(Me.components)
-        Me.OpenMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.SaveMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SelectAllMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DeselectAllMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.MenuSeparator = New System.Windows.Forms.ToolStripSeparator()
-        Me.CloseMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.ClearListMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ShareBox = New System.Windows.Forms.PictureBox()
         Me.ArtworkBox = New System.Windows.Forms.PictureBox()
         Me.CoverBox = New System.Windows.Forms.PictureBox()
@@ -219,32 +219,32 @@ Partial Class Form1
         '
         'TrackContextMenu
         '
-        Me.TrackContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OpenMenuItem, Me.SaveMenuItem, Me.MenuSeparator, Me.CloseMenuItem})
+        Me.TrackContextMenu.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SelectAllMenuItem, Me.DeselectAllMenuItem, Me.MenuSeparator, Me.ClearListMenuItem})
         Me.TrackContextMenu.Name = "ContextMenuStrip1"
         Me.TrackContextMenu.Size = New System.Drawing.Size(137, 76)
         '
-        'OpenMenuItem
+        'SelectAllMenuItem
         '
-        Me.OpenMenuItem.Name = "SelectAllToolStripMenuItem"
-        Me.OpenMenuItem.Size = New System.Drawing.Size(136, 22)
-        Me.OpenMenuItem.Text = "Select All"
+        Me.SelectAllMenuItem.Name = "SelectAllToolStripMenuItem"
+        Me.SelectAllMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.SelectAllMenuItem.Text = "Select All"
         '
-        'SaveMenuItem
+        'DeselectAllMenuItem
         '
-        Me.SaveMenuItem.Name = "DeselectAllToolStripMenuItem"
-        Me.SaveMenuItem.Size = New System.Drawing.Size(136, 22)
-        Me.SaveMenuItem.Text = "Deselect All"
+        Me.DeselectAllMenuItem.Name = "DeselectAllToolStripMenuItem"
+        Me.DeselectAllMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.DeselectAllMenuItem.Text = "Deselect All"
         '
         'MenuSeparator
         '
         Me.MenuSeparator.Name = "ToolStripSeparator1"
         Me.MenuSeparator.Size = New System.Drawing.Size(133, 6)
         '
-        'CloseMenuItem
+        'ClearListMenuItem
         '
-        Me.CloseMenuItem.Name = "SoundCloudToMP3ToolStripMenuItem"
-        Me.CloseMenuItem.Size = New System.Drawing.Size(136, 22)
-        Me.CloseMenuItem.Text = "SoundCloud To MP3"
+        Me.ClearListMenuItem.Name = "SoundCloudToMP3ToolStripMenuItem"
+        Me.ClearListMenuItem.Size = New System.Drawing.Size(136, 22)
+        Me.ClearListMenuItem.Text = "SoundCloud To MP3"
         '
         'ShareBox
         '
@@ -358,10 +358,10 @@ Partial Class Form1
     Friend WithEvents OptionsGroup As System.Windows.Forms.GroupBox
     Friend WithEvents TrackChecks As System.Windows.Forms.CheckedListBox
     Friend WithEvents TrackContextMenu As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents OpenMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents SaveMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SelectAllMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DeselectAllMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents MenuSeparator As System.Windows.Forms.ToolStripSeparator
-    Friend WithEvents CloseMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ClearListMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents TitleLabel As System.Windows.Forms.Label
     Friend WithEvents StatusLabel As System.Windows.Forms.Label
 

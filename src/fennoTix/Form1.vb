@@ -122,7 +122,7 @@ Public Class Form1
         End If
     End Sub
 
-    Private Sub OpenMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OpenMenuItem.Click
+    Private Sub SelectAllMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SelectAllMenuItem.Click
         Dim j As Integer
         For j = 0 To Me.TrackChecks.Items.Count - 1
             Me.TrackChecks.SetItemChecked(j, True)
@@ -133,7 +133,7 @@ Public Class Form1
         Next
     End Sub
 
-    Private Sub SaveMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SaveMenuItem.Click
+    Private Sub DeselectAllMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeselectAllMenuItem.Click
         Dim j As Integer
         For j = 0 To Me.TrackChecks.Items.Count - 1
             Me.TrackChecks.SetItemChecked(j, False)
@@ -144,7 +144,7 @@ Public Class Form1
         Next
     End Sub
 
-    Private Sub CloseMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles CloseMenuItem.Click
+    Private Sub ClearListMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ClearListMenuItem.Click
         Me.TrackChecks.Items.Clear()
         Me.TrackListBox.Items.Clear()
         ' Setting the text re-enables the combo box through TextChanged; the next lines disable it
