@@ -187,13 +187,13 @@ Public Class Form1
     Private Sub DownloadWorker_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles DownloadWorker.DoWork
         Try
             Dim i As Integer
-            Dim hal(Me.TrackListBox.SelectedItems.Count - 1) As String
+            Dim trackIds(Me.TrackListBox.SelectedItems.Count - 1) As String
             For Each item As Object In Me.TrackListBox.SelectedItems
-                hal(i) = CStr(item)
+                trackIds(i) = CStr(item)
                 Dim l As String = ""
                 Dim webClient As New System.Net.WebClient
                 webClient.Proxy = System.Net.WebProxy.GetDefaultProxy()
-                l = webClient.DownloadString("http://api.soundcloud.com/tracks/" + hal(i).ToString + ".json?client_id=YOUR_CLIENT_ID")
+                l = webClient.DownloadString("http://api.soundcloud.com/tracks/" + trackIds(i) + ".json?client_id=YOUR_CLIENT_ID")
                 Dim x As String = l.ToString
                 Dim pattern4 As String = """stream_url"":""(.*?)"""
                 Dim r4 As New Regex(pattern4)
